@@ -583,7 +583,7 @@ Public Class Form1
                     ' Room r is placed at row (r - 1) \ 4 × 2 + 1 and column (r - 1) Mod 4 × 2 +
                     ' 1, with the value 10 + i. For example, room 7 in QD(2) gives row 3, column
                     ' 5, value 12.
-                    nijigenmap(対象DGV)((QD(i) - 1) \ 4 * 2 + 1, (QD(i) - 1) Mod 4 * 2 + 1) = 10 + i
+                    nijigenmap(対象DGV)(((QD(i) - 1) \ 4) * 2 + 1, ((QD(i) - 1) Mod 4) * 2 + 1) = 10 + i
             End Select
         Next
         ' Marks the map as changed for the room map and item list on this click or tick.

@@ -15,6 +15,15 @@ Namespace My
             End Get
         End Property
 
+        'Mono's settings provider writes a setting that still holds its default as an empty value, which reads back
+        'as an empty colour or font at the next start: so every setting is set to its own value before it is saved.
+        Public Overrides Sub Save()
+            For Each setting As Global.System.Configuration.SettingsProperty In Me.Properties
+                Me(setting.Name) = Me(setting.Name)
+            Next
+            MyBase.Save()
+        End Sub
+
         <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("Blue")> _
         Public Property 色部屋マップ表示EXPボーナス() As Color
             Get
