@@ -62,8 +62,8 @@ Friend Module Harness
     End Sub
 
     'On the UI thread: lets it run (timer ticks, Shown events) until condition holds, for 15 seconds at most.
-    Public Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        Dim deadline = DateTime.Now.AddSeconds(15)
+    Public Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 15) As Boolean
+        Dim deadline = DateTime.Now.AddSeconds(seconds)
         Do Until condition()
             If DateTime.Now > deadline Then Return False
             Application.DoEvents()
@@ -87,7 +87,7 @@ End Module
 'The game stand-in, running on a state file; stubs/game/sample.txt with lines replaced or added.
 Public Class Game
     Implements IDisposable
-    Private Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+    Private Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(Game).Assembly.Location), "..", "..", "..", ".."))
     Private Shared ReadOnly Exe As String = Directory.GetFiles(Path.Combine(Root, "stubs", "game", "bin"), "*.exe", SearchOption.AllDirectories)(0)
     Private ReadOnly stateFile As String = Path.GetTempFileName()
     Private ReadOnly layouts As New SemaphoreSlim(0)
@@ -100,7 +100,7 @@ Public Class Game
             old.WaitForExit()
         Next
         Change(False, lines)
-        process = New Process With {.StartInfo = New ProcessStartInfo("mono", """" & Exe & """ """ & stateFile & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}}
+        process = New Process With {.StartInfo = New ProcessStartInfo(Path.ChangeExtension(Exe, Nothing), """" & Exe & """ """ & stateFile & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}}
         AddHandler process.OutputDataReceived, Sub(s, e) If e.Data IsNot Nothing Then layouts.Release()
         process.Start()
         process.BeginOutputReadLine()

@@ -64,7 +64,7 @@ Module Program
             If nextHandle = 2060 Then nextHandle = 2067
         End If
         address = nextAddress
-        nextAddress += (size + 15) \ 16 * 16
+        nextAddress += ((size + 15) \ 16) * 16
         Put(Table + handle * 4, Cells + handle * 4)
         Put(Cells + handle * 4, address)
         Return handle
