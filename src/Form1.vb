@@ -46,7 +46,7 @@ Public Class Form1
     Friend basex, basey As Integer '大本アドレス基点
 
     '描画(DataGrid関連)
-    Friend nijigenmap()(,) As Integer = {New Integer(8, 8) {}, New Integer(8, 8) {}, New Integer(8, 8) {}}
+    Friend nijigenmap()(,) As Integer = {New Integer(8, 8) {}, New Integer(8, 8) {}, New Integer(8, 8) {}, New Integer(8, 8) {}}
     ''' <summary>
     ''' iro takes its length of 30 from maxmapkouhosuu. 設定読み込み writes iro(29), so that constant
     ''' cannot drop below 30.

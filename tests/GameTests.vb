@@ -179,4 +179,39 @@ Public Class GameTests
                  Assert.Equal("", RoomText(2))
              End Sub)
     End Sub
+
+    <Fact>
+    Public Sub CandidateScreenShowsThreePreviewsRechecksAndAdopts()
+        Dim f3 As Form3 = Nothing
+        Using game As New Game("+copy 800000 0 3 2 9 4 5 7 8 10 16", "+copy 880000 1 2 7 0 0 5 9 8 10 0")
+            OnUI(Sub()
+                     Settings.使用バージョン = 1 'the stand-in's is 0: no address is estimated
+                     Settings.部屋マップ表示 = False
+                     F1.設定読み込み()
+                     Fetch()
+                     f3 = maruguri2.My.MyProject.Forms.Form3
+                     Assert.True(WaitFor(Function() f3.Visible AndAlso f3.Label4.Text = "候補数：3"))
+                     Assert.True(f3.DataGridView3.Visible)
+                     Assert.Equal({"800000", "880000"}, {f3.Label2.Text, f3.Label3.Text})
+                     Assert.Equal("G", RoomText(7, f3.DataGridView3))
+                 End Sub)
+            game.Change("-copy", "+copy 800000 0 3 2 9 4 5 7 8 10 16")
+            OnUI(Sub()
+                     Try
+                         f3.Button4.PerformClick()
+                         Assert.Equal("候補数：2", f3.Label4.Text)
+                         Assert.False(f3.DataGridView3.Visible)
+                         Dim live = Convert.ToInt32(f3.Label1.Text, 16)
+                         f3.Button1.PerformClick()
+                         Assert.Equal(live, F1.mapaddress)
+                         Assert.Equal("S", RoomText(3))
+                         Assert.True(WaitFor(Function() Not f3.Visible))
+                     Finally
+                         Settings.使用バージョン = 0
+                         Settings.部屋マップ表示 = True
+                         F1.設定読み込み()
+                     End Try
+                 End Sub)
+        End Using
+    End Sub
 End Class
