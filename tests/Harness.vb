@@ -24,7 +24,9 @@ Friend Module Harness
     Private Sub StartProgram()
         SyncLock started
             If mainForm IsNot Nothing Then Return
-            Settings.Reset()
+            'Every setting starts at its default: what an earlier run saved is dropped.
+            File.Delete(Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.PerUserRoamingAndLocal).FilePath)
+            Settings.Reload()
             Settings.メッセージ通常表示 = False
             Settings.メッセージエラー表示 = False
             Settings.読込間隔 = 100
