@@ -132,6 +132,19 @@ Public Class ProgramTests
                      f2.Close()
                  End Try
                  Assert.Equal(30, F1.DataGridView1.Columns(1).Width)
+                 'A process ID given there replaces the one looked up, and the old handle is closed.
+                 Dim own = Process.GetCurrentProcess().Id
+                 F1.procid = own
+                 Assert.Equal(1, F1.IDとハンドル取得())
+                 Assert.NotEqual(0, F1.hProcess)
+                 f2 = maruguri2.My.MyProject.Forms.Form2
+                 f2.Show()
+                 f2.NumericUpDown1.Value = 1
+                 f2.Button1.PerformClick()
+                 f2.Close()
+                 Assert.Equal(1, F1.procid)
+                 Assert.Equal(0, F1.hProcess)
+                 F1.マップクリア()
              End Sub)
     End Sub
 
