@@ -24,9 +24,10 @@ Friend Module Harness
     Private Sub StartProgram()
         SyncLock started
             If mainForm IsNot Nothing Then Return
-            'Every setting starts at its default: what an earlier run saved is dropped.
-            File.Delete(Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.PerUserRoamingAndLocal).FilePath)
-            Settings.Reload()
+            'Every setting starts at its default, whatever an earlier run saved.
+            For Each setting As Configuration.SettingsProperty In Settings.Properties
+                Settings(setting.Name) = ComponentModel.TypeDescriptor.GetConverter(setting.PropertyType).ConvertFromInvariantString(CStr(setting.DefaultValue))
+            Next
             Settings.メッセージ通常表示 = False
             Settings.メッセージエラー表示 = False
             Settings.読込間隔 = 100

@@ -3,11 +3,6 @@ Namespace My
     'Form1 is the main form; the settings are saved when the program ends.
     Partial Friend Class MyApplication
 
-        Public Sub New()
-            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
-            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
-        End Sub
-
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.maruguri2.Form1
         End Sub
