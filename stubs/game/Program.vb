@@ -2,7 +2,8 @@
 'text state file, it lays that state out in its own memory at the addresses Form1 reads, lays it out again
 'whenever the file changes, and stays up until it is ended. The file, a line each (# starts a comment):
 '  version v | scene n | room r | world w | floor number factor | expbonus n | double n | swap n | boss 0/1
-'  map w0 .. w9                 the floor map record; copy HEXADDRESS w0 .. w9: a further copy of a record
+'  map w0 .. w9                 the floor map record; copy HEXADDRESS w0 .. w9: a further copy of a record, at an
+'                               address in the stand-in's block, 600000 to 8FFFFF (objects take the start of it)
 '  partyA s1 .. s5 | partyB b1 .. b5
 '  chara slot id state level talent exp highest equip1 equip2 fullname shortname
 '  skill slot id value          a skill of the character in that slot
