@@ -459,10 +459,10 @@ Public Class Form1
                         If mapaddress = 0 AndAlso addressosetinbuf(i) <= 4 AndAlso addressosetinbuf(i) >= 0 AndAlso addressosetinbuf(i + 1) >= 1 AndAlso addressosetinbuf(i + 1) <= 16 AndAlso addressosetinbuf(i + 2) >= 1 AndAlso addressosetinbuf(i + 2) <= 16 AndAlso addressosetinbuf(i + 3) <= 16 AndAlso addressosetinbuf(i + 3) >= 0 AndAlso addressosetinbuf(i + 4) <= 16 AndAlso addressosetinbuf(i + 4) >= 0 AndAlso addressosetinbuf(i + 5) >= 1 AndAlso addressosetinbuf(i + 5) <= 16 AndAlso addressosetinbuf(i + 6) >= 1 AndAlso addressosetinbuf(i + 6) <= 16 AndAlso addressosetinbuf(i + 7) >= 1 AndAlso addressosetinbuf(i + 7) <= 16 AndAlso addressosetinbuf(i + 8) >= 1 AndAlso addressosetinbuf(i + 8) <= 16 AndAlso addressosetinbuf(i + 9) <= 16 AndAlso addressosetinbuf(i + 9) >= 0 Then
                             If マップデータ判定(addressosetinbuf, i, 1) = 1 Then
                                 ' Word i of the page lies at address + i × 4.
-                                mapkouho(mapkouhosuu, 10) = address + i * 4
-                                If mapkouho(mapkouhosuu, 10) = suiteimapaddress Then
+                                If address + i * 4 = suiteimapaddress Then
                                     mapaddress = suiteimapaddress
                                 ElseIf mapkouhosuu < maxmapkouhosuu Then
+                                    mapkouho(mapkouhosuu, 10) = address + i * 4
                                     For ii = 0 To 9
                                         mapkouho(mapkouhosuu, ii) = addressosetinbuf(i + ii)
                                     Next
@@ -474,10 +474,10 @@ Public Class Form1
                         ' + 8 are not checked. Its address is word i + 9, and that word must hold
                         ' a room number from 0 to 16.
                         If genzaitiaddress = 0 AndAlso addressosetinbuf(i) = 2060 AndAlso addressosetinbuf(i + 1) = 2061 AndAlso addressosetinbuf(i + 2) = 2062 AndAlso addressosetinbuf(i + 4) = 2063 AndAlso addressosetinbuf(i + 5) = 2064 AndAlso addressosetinbuf(i + 6) = 2065 AndAlso addressosetinbuf(i + 7) = 2066 AndAlso addressosetinbuf(i + 9) <= 16 AndAlso addressosetinbuf(i + 9) >= 0 Then
-                            genzaitikouho(genzaitikouhosuu, 10) = address + (i + 9) * 4
-                            If genzaitikouho(genzaitikouhosuu, 10) = suiteigenzaitiaddress Then
+                            If address + (i + 9) * 4 = suiteigenzaitiaddress Then
                                 genzaitiaddress = suiteigenzaitiaddress
                             ElseIf genzaitikouhosuu < maxgenzaitikouhosuu Then
+                                genzaitikouho(genzaitikouhosuu, 10) = address + (i + 9) * 4
                                 For ii = 0 To 9
                                     genzaitikouho(genzaitikouhosuu, ii) = addressosetinbuf(i + ii)
                                 Next
@@ -2040,7 +2040,7 @@ Public Class Form1
         Try
             If messagenumber <> 0 Then Return 0
             If itemsikibetu = True Then
-                If itemsikibetustatus = 0 AndAlso mapkousinzumi = False Then Return 1
+                If itemsikibetustatus = 0 AndAlso mapkousinzumi = False AndAlso 強制更新 = 0 Then Return 1
                 If IDとハンドル取得() = 0 Then
                     messagenumber = 60
                     Return 0

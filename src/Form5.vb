@@ -322,8 +322,9 @@ Public Class Form5
             Form1.messagenumber = 51
             Return 0
         Finally
-            ' Runs on every return, including the early ones. bmp is left alone because the
+            ' Runs on every return, including the early ones. bmp is left alone once the
             ' PictureBox keeps it.
+            If PictureBox1.Image IsNot bmp Then bmp.Dispose()
             brushkaikeisen.Dispose()
             penkaikeisen.Dispose()
             brushkaikeinaka.Dispose()

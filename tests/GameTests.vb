@@ -37,6 +37,22 @@ Public Class GameTests
     End Sub
 
     <Fact>
+    Public Sub FullScanKeepsTheFirstCandidatesWhenMoreTurnUp()
+        'Thirty copies of the map record and ten of the location run, all below the real ones.
+        Dim copies = Enumerable.Range(0, 30).Select(Function(k) "+copy " & Hex(&H600400 + k * &H30) & " 0 3 2 9 4 5 7 8 10 16").Concat(
+                     Enumerable.Range(0, 10).Select(Function(k) "+copy " & Hex(&H600C00 + k * &H40) & " 2060 2061 2062 0 2063 2064 2065 2066 0 4"))
+        Using game As New Game(copies.ToArray())
+            OnUI(Sub()
+                     Fetch()
+                     Assert.Equal(0, F1.messagenumber)
+                     Assert.Equal({30, 10}, {F1.mapkouhosuu, F1.genzaitikouhosuu})
+                     Assert.Equal({F1.suiteimapaddress, F1.suiteigenzaitiaddress}, {F1.mapaddress, F1.genzaitiaddress})
+                     Assert.Equal("G", RoomText(2))
+                 End Sub)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LocationAdoptsTheOneCandidateAndFramesItsRoom()
         Using game As New Game("room 4")
             OnUI(Sub()
@@ -147,6 +163,14 @@ Public Class GameTests
                          Settings.アイテム識別個別表示B = -1
                          F1.設定読み込み()
                      End Try
+                 End Sub)
+            'Out of the goal room, with no map change pending, a forced refresh still reads the list again.
+            game.Change("room 4")
+            OnUI(Sub() Assert.True(WaitFor(Function() F1.itemsikibetustatus = 0)))
+            game.Change("-item", "+item 8 40")
+            OnUI(Sub()
+                     Assert.Equal(1, F1.アイテム識別メイン(1))
+                     Assert.Equal("アイテム40    ", ListRows(maruguri2.My.MyProject.Forms.Form6.ListView1)(0))
                  End Sub)
         End Using
     End Sub
