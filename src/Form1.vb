@@ -1169,17 +1169,15 @@ Public Class Form1
     End Function
 
     Public Function 推定アドレス取得() As Integer
-        Dim addresskosuu, kijyunadress, address, pitaitiaddress As Integer
+        Dim addresskosuu, address As Integer
         addresskosuu = 0
         Try
             If IDとハンドル取得() = 0 Then Return 0
             If basex = 0 OrElse basey = 0 Then Call Basexy取得()
-            kijyunadress = basex
-            pitaitiaddress = basey
 
             ' siyouversion moves each field index by one 4-byte slot. The map record starts 4
             ' bytes past the address found here.
-            address = AtoV(AtoV(kijyunadress + AtoV(pitaitiaddress + (263 + siyouversion) * 4) * 4))
+            address = AtoV(AtoV(basex + AtoV(basey + (263 + siyouversion) * 4) * 4))
             If address <> 0 Then
                 address += 4
                 ret = ReadProcessMemory(hProcess, address, mapbuf(0), maxokimonosuu, read)
@@ -1195,8 +1193,8 @@ Public Class Form1
                     End If
                 End If
             End If
-            If pitaitiaddress <> 0 Then
-                address = pitaitiaddress + (227 + siyouversion) * 4
+            If basey <> 0 Then
+                address = basey + (227 + siyouversion) * 4
                 If address - 36 >= 0 Then
                     ' Reading from 36 bytes before the candidate puts the candidate word at
                     ' mapbuf(9), since 9 × 4 = 36. This matches the layout of genzaitikouho from
@@ -1228,7 +1226,7 @@ Public Class Form1
     '経験値予測
     Public Function 経験値予測メイン() As Integer
         Try
-            Dim address, ans, kiaddress, jj As Integer
+            Dim kiaddress, jj As Integer
             If messagenumber <> 0 Then Return 0
             If expyosoku = True Then
                 Form4.Show()
@@ -1243,15 +1241,13 @@ Public Class Form1
                     nextexpset = False
                 End If
                 If basex = 0 OrElse basey = 0 Then Call Basexy取得()
-                address = basex
-                ans = basey
 
                 ' The boss forecast runs only while these two words hold exactly these values. Any
                 ' other state shows the normal list once, guarded by nextexpset.
-                If AtoV(ans + (357 + siyouversion) * 4) = 2 AndAlso AtoV(ans + (355 + siyouversion) * 4) = 1 Then
+                If AtoV(basey + (357 + siyouversion) * 4) = 2 AndAlso AtoV(basey + (355 + siyouversion) * 4) = 1 Then
                     ptbsum = 0
-                    kiaddress = AtoV(ans + (196 + siyouversion) * 4)
-                    kiaddress = AtoV(AtoV(address + kiaddress * 4)) + 4
+                    kiaddress = AtoV(basey + (196 + siyouversion) * 4)
+                    kiaddress = AtoV(AtoV(basex + kiaddress * 4)) + 4
                     If ReadProcessMemory(hProcess, kiaddress, mapbuf(0), 5 * 4, read) Then
                         For jj = 0 To 4
                             If mapbuf(jj) > 0 Then ptbsum += 1
@@ -1260,7 +1256,7 @@ Public Class Form1
                     If ptbsum > 0 Then
                         ' expyosokuset makes the boss forecast run once per fight. It is cleared
                         ' again when the normal list is shown.
-                        If expyosokuset = False AndAlso AtoV(ans + 656) = 147 Then
+                        If expyosokuset = False AndAlso AtoV(basey + 656) = 147 Then
                             nextexpset = False
                             If 経験値予測ボス戦時データ取得() > 0 AndAlso 経験値予測ボス戦時経験値計算() > 0 AndAlso 経験値予測経験値差表示(1) > 0 Then
                                 expyosokuset = True
@@ -1297,7 +1293,7 @@ Public Class Form1
     'ボス戦時データ取得
     Public Function 経験値予測ボス戦時データ取得() As Integer
 
-        Dim address, jj, kazu, kiaddress, kijyunaddress, ans, charaaddress, vv, ii, kk As Integer
+        Dim address, jj, kazu, kiaddress, charaaddress, vv, ii, kk As Integer
         Dim daikosuu As Integer = 0
         Dim 名前バッファ(19) As Byte
         Dim ptabuf(4) As Integer
@@ -1306,43 +1302,41 @@ Public Class Form1
             If messagenumber <> 0 Then Return 0
 
             If basex = 0 OrElse basey = 0 Then Call Basexy取得()
-            kijyunaddress = basex
-            ans = basey
 
-            world = AtoV(ans + 736)
-            expbonus = AtoV(ans + (268 + siyouversion) * 4)
-            address = AtoV(ans + 628)
+            world = AtoV(basey + 736)
+            expbonus = AtoV(basey + (268 + siyouversion) * 4)
+            address = AtoV(basey + 628)
 
-            kaisou = AtoV(AtoV(AtoV(kijyunaddress + address * 4)) + 896)
-            usirokarasidou = AtoV(AtoV(AtoV(kijyunaddress + address * 4)) + 1064)
-            maxC = AtoV(ans + 620)
+            kaisou = AtoV(AtoV(AtoV(basex + address * 4)) + 896)
+            usirokarasidou = AtoV(AtoV(AtoV(basex + address * 4)) + 1064)
+            maxC = AtoV(basey + 620)
 
             ' With siyouversion 0 the doubling word is not read, and doubling is off.
-            If siyouversion = 0 Then nibaimode = 0 Else nibaimode = AtoV(ans + 740)
+            If siyouversion = 0 Then nibaimode = 0 Else nibaimode = AtoV(basey + 740)
 
             ptasum = 0 'ptAの数
-            address = AtoV(ans + (194 + siyouversion) * 4)
-            address = AtoV(AtoV(kijyunaddress + address * 4)) + 4
+            address = AtoV(basey + (194 + siyouversion) * 4)
+            address = AtoV(AtoV(basex + address * 4)) + 4
             ' Five Integers, 20 bytes. Each nonzero entry counts as one ptA member.
             If ReadProcessMemory(hProcess, address, ptabuf(0), 5 * 4, read) Then
                 For ii = 0 To 4
                     If ptabuf(ii) > 0 Then ptasum += 1
                 Next
             End If
-            irekaeflag = AtoV(ans + (479 + siyouversion) * 4) 'ptA入れ替えフラグ 2023/12/26
+            irekaeflag = AtoV(basey + (479 + siyouversion) * 4) 'ptA入れ替えフラグ 2023/12/26
             Array.Clear(expamari, 0, expamari.Length)
             Array.Clear(charaname, 0, charaname.Length)
             Array.Clear(expbairitu, 0, expbairitu.Length)
             Array.Clear(charaid, 0, charaid.Length)
             sendoulv = 0 '最大レベル初期化
             vv = 0
-            kiaddress = AtoV(ans + 604)
-            kiaddress = AtoV(AtoV(kijyunaddress + kiaddress * 4))
+            kiaddress = AtoV(basey + 604)
+            kiaddress = AtoV(AtoV(basex + kiaddress * 4))
             ' Character slots are read from index 20 up to maxC inclusive. A zero id marks an
             ' empty slot.
             For ii = 20 To maxC
                 address = AtoV(kiaddress + ii * 4)
-                charaaddress = AtoV(AtoV(kijyunaddress + address * 4))
+                charaaddress = AtoV(AtoV(basex + address * 4))
                 address = AtoV(charaaddress + 0)
                 If address = 0 Then
                     Continue For
@@ -1382,7 +1376,7 @@ Public Class Form1
                 charaid(vv) = address 'キャラIDを取得
                 genzaiexp(vv) = AtoV(charaaddress + 52) '現在経験値取得
                 address = AtoV(charaaddress + 192)
-                maxtoutatulv(vv) = AtoV(AtoV(AtoV(kijyunaddress + address * 4)) + 128)
+                maxtoutatulv(vv) = AtoV(AtoV(AtoV(basex + address * 4)) + 128)
 
                 If exptansyukuname = False Then
                     jj = 4
@@ -1392,7 +1386,7 @@ Public Class Form1
                     kazu = 10
                 End If
                 address = AtoV(charaaddress + jj * 4)
-                address = AtoV(AtoV(kijyunaddress + address * 4))
+                address = AtoV(AtoV(basex + address * 4))
                 ret = ReadProcessMemory(hProcess, address, mapbuf(0), kazu, read)
 
                 Array.Clear(名前バッファ, 0, 名前バッファ.Length)
@@ -1407,9 +1401,9 @@ Public Class Form1
                 charaname(vv) = System.Text.Encoding.GetEncoding(932).GetString(名前バッファ)
 
                 jj = AtoV(charaaddress + 152)
-                address = AtoV(ans + 608)
-                address = AtoV(AtoV(AtoV(kijyunaddress + address * 4)) + jj * 4)
-                address = AtoV(AtoV(kijyunaddress + address * 4)) + 4
+                address = AtoV(basey + 608)
+                address = AtoV(AtoV(AtoV(basex + address * 4)) + jj * 4)
+                address = AtoV(AtoV(basex + address * 4)) + 4
                 Select Case AtoV(address)
                     Case 55
                         expbairitu(vv) += 30
@@ -1428,9 +1422,9 @@ Public Class Form1
                 End Select
 
                 jj = AtoV(charaaddress + 156)
-                address = AtoV(ans + 608)
-                address = AtoV(AtoV(AtoV(kijyunaddress + address * 4)) + jj * 4)
-                address = AtoV(AtoV(kijyunaddress + address * 4)) + 4
+                address = AtoV(basey + 608)
+                address = AtoV(AtoV(AtoV(basex + address * 4)) + jj * 4)
+                address = AtoV(AtoV(basex + address * 4)) + 4
 
                 Select Case AtoV(address)
                     Case 206
@@ -1442,8 +1436,8 @@ Public Class Form1
 
                 jj = AtoV(charaaddress + 176)
                 For kk = 1 To 20
-                    address = AtoV(AtoV(AtoV(kijyunaddress + jj * 4)) + kk * 4)
-                    address = AtoV(AtoV(kijyunaddress + address * 4))
+                    address = AtoV(AtoV(AtoV(basex + jj * 4)) + kk * 4)
+                    address = AtoV(AtoV(basex + address * 4))
                     Select Case AtoV(address + 0)
                         Case 271
                             If charalv(vv) < 50 Then
@@ -1688,8 +1682,6 @@ Public Class Form1
         Dim jj As Integer
         Dim a As Integer
         Dim ii As Integer
-        Dim address As Integer
-        Dim kiaddress As Integer
         Dim kaiaddress As Integer
         Dim charaaddress As Integer
         Dim 名前バッファ(19) As Byte
@@ -1698,19 +1690,17 @@ Public Class Form1
         Try
             If messagenumber <> 0 Then Return 0
             If basex = 0 OrElse basey = 0 Then Call Basexy取得()
-            address = basex
-            kiaddress = basey
-            maxC = AtoV(kiaddress + 620)
+            maxC = AtoV(basey + 620)
             Array.Clear(expamari, 0, expamari.Length)
             Array.Clear(charaname, 0, charaname.Length)
             Array.Clear(charaid, 0, charaid.Length)
 
             x = 0
-            kaiaddress = AtoV(kiaddress + 604)
-            kaiaddress = AtoV(AtoV(address + kaiaddress * 4))
+            kaiaddress = AtoV(basey + 604)
+            kaiaddress = AtoV(AtoV(basex + kaiaddress * 4))
             For ii = 20 To maxC
                 jj = AtoV(kaiaddress + ii * 4)
-                charaaddress = AtoV(AtoV(address + jj * 4))
+                charaaddress = AtoV(AtoV(basex + jj * 4))
                 jj = AtoV(charaaddress + 0)
                 ' Ids 0, 1, 27 and 72 are never listed here. Unlike the boss path, only
                 ' registration state 4 is skipped.
@@ -1731,7 +1721,7 @@ Public Class Form1
                             charaid(x) = jj
                             genzaiexp(x) = AtoV(charaaddress + 52)
                             a = AtoV(charaaddress + 192)
-                            maxtoutatulv(x) = AtoV(AtoV(AtoV(address + a * 4)) + 128)
+                            maxtoutatulv(x) = AtoV(AtoV(AtoV(basex + a * 4)) + 128)
 
                             If exptansyukuname = False Then
                                 a = 4
@@ -1741,7 +1731,7 @@ Public Class Form1
                                 jj = 10
                             End If
                             a = AtoV(charaaddress + a * 4) '名前
-                            a = AtoV(AtoV(address + a * 4))
+                            a = AtoV(AtoV(basex + a * 4))
                             ret = ReadProcessMemory(hProcess, a, mapbuf(0), jj, read)
 
                             Array.Clear(名前バッファ, 0, 名前バッファ.Length)
@@ -1866,7 +1856,7 @@ Public Class Form1
     End Sub
 
     Public Function 部屋マップ表示メイン(Optional 強制更新 As Integer = 0) As Integer
-        Dim ii, address, ans, kiaddress, jj, num As Integer
+        Dim ii, kiaddress, jj, num As Integer
         Dim x As Boolean
         Dim 部屋マップ表示画像描画結果バッファ(3) As Integer
         ' Column and row offsets for up, right, down and left. ZZ(pp, 0) moves the column and
@@ -1889,10 +1879,8 @@ Public Class Form1
                     Return 0
                 End If
                 If basex = 0 OrElse basey = 0 Then Call Basexy取得()
-                address = basex
-                ans = basey
                 '歩行中
-                If itemsikibetu = False OrElse 強制更新 = 1 Then iiq = AtoV(ans + 656)
+                If itemsikibetu = False OrElse 強制更新 = 1 Then iiq = AtoV(basey + 656)
                 If iiq <> 147 Then Return 1
                 ' QD(0) is read again here only when 現在地枠移動 is not keeping it current, or when the
                 ' update is forced.
@@ -1910,10 +1898,10 @@ Public Class Form1
                     QD(0) = intbuf
                 End If
 
-                kiaddress = AtoV(ans + (225 + siyouversion) * 4)
-                kiaddress = AtoV(AtoV(address + kiaddress * 4))
+                kiaddress = AtoV(basey + (225 + siyouversion) * 4)
+                kiaddress = AtoV(AtoV(basex + kiaddress * 4))
                 jj = AtoV(kiaddress + QD(0) * 4)
-                ii = AtoV(AtoV(address + jj * 4))
+                ii = AtoV(AtoV(basex + jj * 4))
                 ' This polls up to 11 times, 100 ms apart. If the value is still 0, the room is
                 ' read again and polled up to 41 more times before message 47.
                 For num = 0 To 10
@@ -1933,7 +1921,7 @@ Public Class Form1
                     End If
                     QD(0) = intbuf
                     jj = AtoV(kiaddress + QD(0) * 4)
-                    ii = AtoV(AtoV(address + jj * 4))
+                    ii = AtoV(AtoV(basex + jj * 4))
                     For num = 0 To 40
                         If AtoV(ii + 0) <> 0 Then Exit For
                         System.Threading.Thread.Sleep(100)
@@ -1956,10 +1944,10 @@ Public Class Form1
                     Return 0
                 End If
                 mapdataindex = num
-                kiaddress = AtoV(ans + (602 + siyouversion) * 4) + 0
-                kiaddress = AtoV(AtoV(AtoV(address + kiaddress * 4)))
-                kiaddress = AtoV(AtoV(AtoV(address + kiaddress * 4)))
-                kiaddress = AtoV(AtoV(address + kiaddress * 4))
+                kiaddress = AtoV(basey + (602 + siyouversion) * 4)
+                kiaddress = AtoV(AtoV(AtoV(basex + kiaddress * 4)))
+                kiaddress = AtoV(AtoV(AtoV(basex + kiaddress * 4)))
+                kiaddress = AtoV(AtoV(basex + kiaddress * 4))
                 Dim i, j, k As Integer
                 ' i is the column and j the row of the current room in the 9×9 grid. For example,
                 ' room 6 gives i = 3 and j = 3.
@@ -2111,23 +2099,20 @@ Public Class Form1
 
     Public Sub クエストアイテムアドレス取得()
         Dim ii, jj, ss, list_address, quest_it_address As Integer
-        Dim kai_address, kounin_address, mold As Integer
+        Dim mold As Integer
         Try
-            kai_address = basex
-            kounin_address = basey
-
-            ss = AtoV(kounin_address + 156 * 4)
+            ss = AtoV(basey + 156 * 4)
             ' The slot count is capped at 999, so at most 1000 slots are read.
             If ss >= 1000 Then ss = 999
-            list_address = AtoV(kounin_address + 608)
-            list_address = AtoV(AtoV(kai_address + list_address * 4))
+            list_address = AtoV(basey + 608)
+            list_address = AtoV(AtoV(basex + list_address * 4))
 
             Array.Clear(questitemaddress, 0, questitemaddress.Length)
             akiaddress = 0
             nextquestitemindex = 0
             For ii = 1 To ss + 1
                 jj = AtoV(list_address + ii * 4)
-                quest_it_address = AtoV(AtoV(kai_address + jj * 4))
+                quest_it_address = AtoV(AtoV(basex + jj * 4))
                 mold = AtoV(quest_it_address + 0)
                 If mold = &H8 Then 'クエストアイテムアドレス格納
                     questitemaddress(nextquestitemindex) = quest_it_address + 0
