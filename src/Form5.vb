@@ -102,8 +102,7 @@ Public Class Form5
 
         Dim i As Integer
         Dim seigyoten As Point()
-        Dim forei As Integer
-        Dim patencoutsize As Integer
+        Dim okimonoindex As Integer
         Dim gridsize As Integer
 
 
@@ -117,14 +116,10 @@ Public Class Form5
                 With Form1
                     gridsize = .heyamapgridsize
 
-                    Dim kaisiirekaeindex As Integer
                     ' Maps 407 and 408 are drawn upright into a temporary bitmap and then pasted
                     ' rotated; all other maps are drawn straight onto bmp.
                     If .mapid <> 407 AndAlso .mapid <> 408 Then
-                        kaisiirekaeindex = .mapdataindex
-                        patencoutsize = UBound(mapdata)
-
-                        For i = kaisiirekaeindex To patencoutsize
+                        For i = .mapdataindex To UBound(mapdata)
                             ' 頂点配列作成 returns Nothing on error, so messagenumber is checked before
                             ' the points are used.
                             seigyoten = 頂点配列作成(mapdata(i), 0, Nothing)
@@ -172,11 +167,8 @@ Public Class Form5
                             Dim hosei As Integer
                             ' Starts outlines one pixel in rather than at the form margin.
                             hosei = 1
-                            kaisiirekaeindex = .mapdataindex
-                            patencoutsize = UBound(mapdata)
 
-
-                            For i = kaisiirekaeindex To patencoutsize
+                            For i = .mapdataindex To UBound(mapdata)
                                 seigyoten = 頂点配列作成(mapdata(i), hosei, Nothing)
                                 If .messagenumber <> 0 Then
                                     Return 0
@@ -229,76 +221,76 @@ Public Class Form5
                     ' margin + offset, so cell 5, gridsize 6, margin 10 and offset 2 give 42. A
                     ' type with no matching case uses moji(18) and iro(26), and empty text skips
                     ' the label.
-                    For forei = 0 To 39
-                        If .okimono(forei, 0) <> 0 Then
-                            Select Case .okimono(forei, 0)
+                    For okimonoindex = 0 To Form1.maxokimonosuu - 1
+                        If .okimono(okimonoindex, 0) <> 0 Then
+                            Select Case .okimono(okimonoindex, 0)
                                 Case 212
                                     If .moji(0).Length <> 0 Then
                                         Using Brushmoji As New SolidBrush(.iro(0))
-                                            gr.DrawString(.moji(0), .heyamapfont, Brushmoji, New Point(.okimono(forei, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(forei, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
+                                            gr.DrawString(.moji(0), .heyamapfont, Brushmoji, New Point(.okimono(okimonoindex, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(okimonoindex, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
                                         End Using
                                     End If
 
                                 Case 213
                                     If .moji(1).Length <> 0 Then
                                         Using Brushmoji As New SolidBrush(.iro(1))
-                                            gr.DrawString(.moji(1), .heyamapfont, Brushmoji, New Point(.okimono(forei, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(forei, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
+                                            gr.DrawString(.moji(1), .heyamapfont, Brushmoji, New Point(.okimono(okimonoindex, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(okimonoindex, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
                                         End Using
                                     End If
 
                                 Case 206
                                     If .moji(15).Length <> 0 Then
                                         Using Brushmoji As New SolidBrush(.iro(23))
-                                            gr.DrawString(.moji(15), .heyamapfont, Brushmoji, New Point(.okimono(forei, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(forei, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
+                                            gr.DrawString(.moji(15), .heyamapfont, Brushmoji, New Point(.okimono(okimonoindex, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(okimonoindex, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
                                         End Using
                                     End If
 
                                 Case 201
                                     If .moji(11).Length <> 0 Then
                                         Using Brushmoji As New SolidBrush(.iro(19))
-                                            gr.DrawString(.moji(11), .heyamapfont, Brushmoji, New Point(.okimono(forei, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(forei, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
+                                            gr.DrawString(.moji(11), .heyamapfont, Brushmoji, New Point(.okimono(okimonoindex, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(okimonoindex, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
                                         End Using
                                     End If
 
                                 Case 204
                                     If .moji(12).Length <> 0 Then
                                         Using Brushmoji As New SolidBrush(.iro(20))
-                                            gr.DrawString(.moji(12), .heyamapfont, Brushmoji, New Point(.okimono(forei, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(forei, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
+                                            gr.DrawString(.moji(12), .heyamapfont, Brushmoji, New Point(.okimono(okimonoindex, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(okimonoindex, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
                                         End Using
                                     End If
 
                                 Case 214
                                     If .moji(16).Length <> 0 Then
                                         Using Brushmoji As New SolidBrush(.iro(24))
-                                            gr.DrawString(.moji(16), .heyamapfont, Brushmoji, New Point(.okimono(forei, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(forei, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
+                                            gr.DrawString(.moji(16), .heyamapfont, Brushmoji, New Point(.okimono(okimonoindex, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(okimonoindex, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
                                         End Using
                                     End If
 
                                 Case 202
                                     If .moji(17).Length <> 0 Then
                                         Using Brushmoji As New SolidBrush(.iro(25))
-                                            gr.DrawString(.moji(17), .heyamapfont, Brushmoji, New Point(.okimono(forei, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(forei, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
+                                            gr.DrawString(.moji(17), .heyamapfont, Brushmoji, New Point(.okimono(okimonoindex, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(okimonoindex, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
                                         End Using
                                     End If
 
                                 Case 208
                                     If .moji(13).Length <> 0 Then
                                         Using Brushmoji As New SolidBrush(.iro(21))
-                                            gr.DrawString(.moji(13), .heyamapfont, Brushmoji, New Point(.okimono(forei, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(forei, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
+                                            gr.DrawString(.moji(13), .heyamapfont, Brushmoji, New Point(.okimono(okimonoindex, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(okimonoindex, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
                                         End Using
                                     End If
 
                                 Case 210
                                     If .moji(14).Length <> 0 Then
                                         Using Brushmoji As New SolidBrush(.iro(22))
-                                            gr.DrawString(.moji(14), .heyamapfont, Brushmoji, New Point(.okimono(forei, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(forei, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
+                                            gr.DrawString(.moji(14), .heyamapfont, Brushmoji, New Point(.okimono(okimonoindex, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(okimonoindex, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
                                         End Using
                                     End If
 
                                 Case Else
                                     If .moji(18).Length <> 0 Then
                                         Using Brushmoji As New SolidBrush(.iro(26))
-                                            gr.DrawString(.moji(18), .heyamapfont, Brushmoji, New Point(.okimono(forei, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(forei, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
+                                            gr.DrawString(.moji(18), .heyamapfont, Brushmoji, New Point(.okimono(okimonoindex, 1) * gridsize + .heyamapmargin + .heyamapmojiitihoseix, .okimono(okimonoindex, 2) * gridsize + .heyamapmargin + .heyamapmojiitihoseiy))
                                         End Using
                                     End If
                             End Select
@@ -317,6 +309,7 @@ Public Class Form5
 
                 Return 1
             End If
+            Return 0
         Catch
             ' Any drawing exception is reported as 51.
             Form1.messagenumber = 51
