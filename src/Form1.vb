@@ -28,7 +28,7 @@ Public Class Form1
     Friend Const maxgenzaitikouhosuu As Integer = 10 '現在地アドレス候補の最大数
 
     ''' <summary>
-    ''' Also used as the 40-byte read size for map records and as the retry count in 部屋マップ表示メイン.
+    ''' Also used as the retry count in 部屋マップ表示メイン.
     ''' </summary>
     Friend Const maxokimonosuu As Integer = 40 '置物の数 ボス部屋の中もあるからね
 
@@ -374,7 +374,7 @@ Public Class Form1
             If IDとハンドル取得() = 0 Then Return 0
             If mapaddress <> 0 Then '有効なマップアドレスがわかっている場合
                 ' 40 bytes fill exactly the ten Integers of mapbuf.
-                ret = ReadProcessMemory(hProcess, mapaddress, mapbuf(0), maxokimonosuu, read)
+                ret = ReadProcessMemory(hProcess, mapaddress, mapbuf(0), checkkosuu * 4, read)
                 If ret = True Then
                     If マップデータ判定(mapbuf, 0, 0) = 0 Then
                         messagenumber = 3
@@ -1000,7 +1000,7 @@ Public Class Form1
                 messagenumber = 10
                 Return 0
             End If
-            ret = ReadProcessMemory(hProcess, mapaddress, mapbuf(0), maxokimonosuu, read)
+            ret = ReadProcessMemory(hProcess, mapaddress, mapbuf(0), checkkosuu * 4, read)
             If ret = True Then
                 If マップデータ判定(mapbuf, 0, 0) = 0 Then
                     ' Returns 2 without an error, so a failed check does not stop the timer by
@@ -1180,7 +1180,7 @@ Public Class Form1
             address = AtoV(AtoV(basex + AtoV(basey + (263 + siyouversion) * 4) * 4))
             If address <> 0 Then
                 address += 4
-                ret = ReadProcessMemory(hProcess, address, mapbuf(0), maxokimonosuu, read)
+                ret = ReadProcessMemory(hProcess, address, mapbuf(0), checkkosuu * 4, read)
                 If ret = True AndAlso マップデータ判定(mapbuf, 0, 0) = 1 Then
                     addresskosuu += 1
                     suiteimapaddress = address
@@ -1199,7 +1199,7 @@ Public Class Form1
                     ' Reading from 36 bytes before the candidate puts the candidate word at
                     ' mapbuf(9), since 9 × 4 = 36. This matches the layout of genzaitikouho from
                     ' the full scan.
-                    ret = ReadProcessMemory(hProcess, address - 36, mapbuf(0), maxokimonosuu, read)
+                    ret = ReadProcessMemory(hProcess, address - 36, mapbuf(0), checkkosuu * 4, read)
                     If ret = True AndAlso mapbuf(9) >= 1 AndAlso mapbuf(9) <= 16 Then
                         addresskosuu += 2
                         suiteigenzaitiaddress = address
@@ -1622,7 +1622,7 @@ Public Class Form1
             If keisannninnzuu = 0 Then Return 1
             Dim newlvitem(keisannninnzuu - 1) As ListViewItem
             Dim oi, hoi As Integer
-            For oi = 0 To 81
+            For oi = 0 To maxkeisannninnzuu - 1
                 expindex(oi) = oi
             Next oi
             ' Sorts all 82 slots by expamari in ascending order and carries the original indices
@@ -1630,7 +1630,7 @@ Public Class Form1
             Array.Sort(Of Long, Integer)(expamari, expindex)
             With Form4.ListView1
                 .BeginUpdate()
-                For oi = 81 To 0 Step -1
+                For oi = maxkeisannninnzuu - 1 To 0 Step -1
                     hoi = expindex(oi)
                     If charaid(hoi) <> 0 Then
                         ' After the sort, expamari is in sorted order while charaname and charaid

@@ -66,7 +66,7 @@ Public Class Form3
             Exit Sub
         End If
         'マップ候補データ上のエリア数値を参照して取得できるかチェック
-        f1.ret = Form1.ReadProcessMemory(f1.hProcess, sanmapkouho(番数, 10), f1.mapbuf(0), 40, f1.read)
+        f1.ret = Form1.ReadProcessMemory(f1.hProcess, sanmapkouho(番数, 10), f1.mapbuf(0), Form1.checkkosuu * 4, f1.read)
         If f1.ret Then
             If f1.マップデータ判定(Form1.mapbuf, 0, 0) = 0 Then
                 If f1.errormessage Then MsgBox("このマップ候補は現在データ判定NGです。正しい候補を選択して下さい。")
@@ -108,7 +108,7 @@ Public Class Form3
         For k = 0 To saisyomapkouhosuu - 1
             If f1.mapkouho(k, 1) <> 0 Then
                 l = 1
-                f1.ret = Form1.ReadProcessMemory(f1.hProcess, f1.mapkouho(k, 10), f1.mapbuf(0), 40, f1.read)
+                f1.ret = Form1.ReadProcessMemory(f1.hProcess, f1.mapkouho(k, 10), f1.mapbuf(0), Form1.checkkosuu * 4, f1.read)
 
                 If f1.ret Then
                     If f1.マップデータ判定(Form1.mapbuf, 0, 0) = 0 Then
