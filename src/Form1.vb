@@ -439,32 +439,32 @@ Public Class Form1
     Public Function メモリ全量読込() As Integer
         ' One page is 4096 bytes, or 1024 Integers. The nine extra Integers (36 bytes) let a
         ' ten-word record that starts near the page end be read whole, giving 1033 slots.
-        Dim addressosetinbuf(1032) As Integer
+        Dim pagebuf(1032) As Integer
         Try
             Dim address As Integer
-            Dim checkosetin As Integer
+            Dim matagikosuu As Integer
             ' 65,536 pages of 4096 bytes cover the first 256 MiB of the address space.
             For address = 0 To &HFFFFFFF Step itipage
                 If ReadProcessMemory(hProcess, address + itipage, intbuf, 4, read) = True Then '次のページが読めるなら境界をまたぐ分も読む
-                    checkosetin = 9
+                    matagikosuu = 9
                 Else
-                    checkosetin = 0
+                    matagikosuu = 0
                 End If
-                If ReadProcessMemory(hProcess, address, addressosetinbuf(0), itipage + checkosetin * 4, read) = True Then
+                If ReadProcessMemory(hProcess, address, pagebuf(0), itipage + matagikosuu * 4, read) = True Then
                     ' With the next page readable, i runs to 1023 and i + 9 reaches slot 1032.
                     ' Without it, i + 9 stops at slot 1023, the last word of this page.
-                    For i = 0 To 1014 + checkosetin
+                    For i = 0 To 1014 + matagikosuu
                         ' These are the same range checks マップデータ判定 makes, so it is called with
                         ' 一部省略 = 1 below.
-                        If mapaddress = 0 AndAlso addressosetinbuf(i) <= 4 AndAlso addressosetinbuf(i) >= 0 AndAlso addressosetinbuf(i + 1) >= 1 AndAlso addressosetinbuf(i + 1) <= 16 AndAlso addressosetinbuf(i + 2) >= 1 AndAlso addressosetinbuf(i + 2) <= 16 AndAlso addressosetinbuf(i + 3) <= 16 AndAlso addressosetinbuf(i + 3) >= 0 AndAlso addressosetinbuf(i + 4) <= 16 AndAlso addressosetinbuf(i + 4) >= 0 AndAlso addressosetinbuf(i + 5) >= 1 AndAlso addressosetinbuf(i + 5) <= 16 AndAlso addressosetinbuf(i + 6) >= 1 AndAlso addressosetinbuf(i + 6) <= 16 AndAlso addressosetinbuf(i + 7) >= 1 AndAlso addressosetinbuf(i + 7) <= 16 AndAlso addressosetinbuf(i + 8) >= 1 AndAlso addressosetinbuf(i + 8) <= 16 AndAlso addressosetinbuf(i + 9) <= 16 AndAlso addressosetinbuf(i + 9) >= 0 Then
-                            If マップデータ判定(addressosetinbuf, i, 1) = 1 Then
+                        If mapaddress = 0 AndAlso pagebuf(i) <= 4 AndAlso pagebuf(i) >= 0 AndAlso pagebuf(i + 1) >= 1 AndAlso pagebuf(i + 1) <= 16 AndAlso pagebuf(i + 2) >= 1 AndAlso pagebuf(i + 2) <= 16 AndAlso pagebuf(i + 3) <= 16 AndAlso pagebuf(i + 3) >= 0 AndAlso pagebuf(i + 4) <= 16 AndAlso pagebuf(i + 4) >= 0 AndAlso pagebuf(i + 5) >= 1 AndAlso pagebuf(i + 5) <= 16 AndAlso pagebuf(i + 6) >= 1 AndAlso pagebuf(i + 6) <= 16 AndAlso pagebuf(i + 7) >= 1 AndAlso pagebuf(i + 7) <= 16 AndAlso pagebuf(i + 8) >= 1 AndAlso pagebuf(i + 8) <= 16 AndAlso pagebuf(i + 9) <= 16 AndAlso pagebuf(i + 9) >= 0 Then
+                            If マップデータ判定(pagebuf, i, 1) = 1 Then
                                 ' Word i of the page lies at address + i × 4.
                                 If address + i * 4 = suiteimapaddress Then
                                     mapaddress = suiteimapaddress
                                 ElseIf mapkouhosuu < maxmapkouhosuu Then
                                     mapkouho(mapkouhosuu, 10) = address + i * 4
                                     For ii = 0 To 9
-                                        mapkouho(mapkouhosuu, ii) = addressosetinbuf(i + ii)
+                                        mapkouho(mapkouhosuu, ii) = pagebuf(i + ii)
                                     Next
                                     mapkouhosuu += 1
                                 End If
@@ -473,13 +473,13 @@ Public Class Form1
                         ' The location candidate follows a fixed run of values; words i + 3 and i
                         ' + 8 are not checked. Its address is word i + 9, and that word must hold
                         ' a room number from 0 to 16.
-                        If genzaitiaddress = 0 AndAlso addressosetinbuf(i) = 2060 AndAlso addressosetinbuf(i + 1) = 2061 AndAlso addressosetinbuf(i + 2) = 2062 AndAlso addressosetinbuf(i + 4) = 2063 AndAlso addressosetinbuf(i + 5) = 2064 AndAlso addressosetinbuf(i + 6) = 2065 AndAlso addressosetinbuf(i + 7) = 2066 AndAlso addressosetinbuf(i + 9) <= 16 AndAlso addressosetinbuf(i + 9) >= 0 Then
+                        If genzaitiaddress = 0 AndAlso pagebuf(i) = 2060 AndAlso pagebuf(i + 1) = 2061 AndAlso pagebuf(i + 2) = 2062 AndAlso pagebuf(i + 4) = 2063 AndAlso pagebuf(i + 5) = 2064 AndAlso pagebuf(i + 6) = 2065 AndAlso pagebuf(i + 7) = 2066 AndAlso pagebuf(i + 9) <= 16 AndAlso pagebuf(i + 9) >= 0 Then
                             If address + (i + 9) * 4 = suiteigenzaitiaddress Then
                                 genzaitiaddress = suiteigenzaitiaddress
                             ElseIf genzaitikouhosuu < maxgenzaitikouhosuu Then
                                 genzaitikouho(genzaitikouhosuu, 10) = address + (i + 9) * 4
                                 For ii = 0 To 9
-                                    genzaitikouho(genzaitikouhosuu, ii) = addressosetinbuf(i + ii)
+                                    genzaitikouho(genzaitikouhosuu, ii) = pagebuf(i + ii)
                                 Next
                                 genzaitikouhosuu += 1
                             End If
@@ -592,21 +592,21 @@ Public Class Form1
 
     'マップ色塗り
     Public Sub マップ色塗り(対象DGV As Integer)
-        Dim DGVname As DataGridView 'フォーム3は対応しているがフォーム4-6は未対応なので使う時に編集が必要 2023/8/2
+        Dim DGV As DataGridView 'フォーム3は対応しているがフォーム4-6は未対応なので使う時に編集が必要 2023/8/2
         Dim i, j As Integer
         Select Case 対象DGV
             Case 0
-                DGVname = DataGridView1
+                DGV = DataGridView1
             Case 1
-                DGVname = Form3.DataGridView1
+                DGV = Form3.DataGridView1
             Case 2
-                DGVname = Form3.DataGridView2
+                DGV = Form3.DataGridView2
             Case 3
-                DGVname = Form3.DataGridView3
+                DGV = Form3.DataGridView3
             Case Else
                 Exit Sub
         End Select
-        DGVname.CurrentCell = Nothing
+        DGV.CurrentCell = Nothing
         For i = 0 To 8
             For j = 0 To 8
                 ' Cells whose row and column are both even are pillars.
@@ -614,52 +614,51 @@ Public Class Form1
                     ' nijigenmap is indexed (row, column), while Item takes (column, row).
                     Select Case nijigenmap(対象DGV)(j, i)
                         Case 2
-                            DGVname.Item(i, j).Style = cellstyle(1)
-                            DGVname.Item(i, j).Value = ""
+                            DGV.Item(i, j).Style = cellstyle(1)
+                            DGV.Item(i, j).Value = ""
                         Case 3
-                            DGVname.Item(i, j).Style = cellstyle(13)
-                            DGVname.Item(i, j).Value = ""
+                            DGV.Item(i, j).Style = cellstyle(13)
+                            DGV.Item(i, j).Value = ""
                         Case 4, 5
-                            DGVname.Item(i, j).Style = cellstyle(12)
-                            DGVname.Item(i, j).Value = ""
+                            DGV.Item(i, j).Style = cellstyle(12)
+                            DGV.Item(i, j).Value = ""
                         Case 12
-                            DGVname.Item(i, j).Style = cellstyle(2)
-                            DGVname.Item(i, j).Value = moji(2)
+                            DGV.Item(i, j).Style = cellstyle(2)
+                            DGV.Item(i, j).Value = moji(2)
                         Case 13
-                            DGVname.Item(i, j).Style = cellstyle(3)
-                            DGVname.Item(i, j).Value = moji(3)
+                            DGV.Item(i, j).Style = cellstyle(3)
+                            DGV.Item(i, j).Value = moji(3)
                         Case 14
-                            DGVname.Item(i, j).Style = cellstyle(4)
-                            DGVname.Item(i, j).Value = moji(4)
+                            DGV.Item(i, j).Style = cellstyle(4)
+                            DGV.Item(i, j).Value = moji(4)
                         Case 15
-                            DGVname.Item(i, j).Style = cellstyle(5)
-                            DGVname.Item(i, j).Value = moji(5)
+                            DGV.Item(i, j).Style = cellstyle(5)
+                            DGV.Item(i, j).Value = moji(5)
                         Case 16
-                            DGVname.Item(i, j).Style = cellstyle(6)
-                            DGVname.Item(i, j).Value = moji(6)
+                            DGV.Item(i, j).Style = cellstyle(6)
+                            DGV.Item(i, j).Value = moji(6)
                         Case 17
-                            DGVname.Item(i, j).Style = cellstyle(7)
-                            DGVname.Item(i, j).Value = moji(7)
+                            DGV.Item(i, j).Style = cellstyle(7)
+                            DGV.Item(i, j).Value = moji(7)
                         Case 18
-                            DGVname.Item(i, j).Style = cellstyle(8)
-                            DGVname.Item(i, j).Value = moji(8)
+                            DGV.Item(i, j).Style = cellstyle(8)
+                            DGV.Item(i, j).Value = moji(8)
                         Case 19
-                            DGVname.Item(i, j).Style = cellstyle(9)
-                            DGVname.Item(i, j).Value = moji(9)
+                            DGV.Item(i, j).Style = cellstyle(9)
+                            DGV.Item(i, j).Value = moji(9)
                         Case 20
-                            DGVname.Item(i, j).Style = cellstyle(10)
-                            DGVname.Item(i, j).Value = moji(10)
+                            DGV.Item(i, j).Style = cellstyle(10)
+                            DGV.Item(i, j).Value = moji(10)
                         Case Else
-                            DGVname.Item(i, j).Style = cellstyle(14)
-                            DGVname.Item(i, j).Value = ""
+                            DGV.Item(i, j).Style = cellstyle(14)
+                            DGV.Item(i, j).Value = ""
                     End Select
                 Else
-                    DGVname.Item(i, j).Style = cellstyle(0)
-                    DGVname.Item(i, j).Value = ""
+                    DGV.Item(i, j).Style = cellstyle(0)
+                    DGV.Item(i, j).Value = ""
                 End If
             Next
         Next
-        DGVname = Nothing
     End Sub
 
     'マップクリア
@@ -1803,18 +1802,18 @@ Public Class Form1
 
     '経験値計算
     Public Function 最大経験値取得(lv As Integer, saidaitoutatulv As Integer) As Integer
-        Dim kakutokuexp As Integer
+        Dim saidaiexp As Integer
         If lv > 100 Then
             ' Callers skip level 9999 and up, so (lv - 100) * 50000 stays below 494,950,000 and
             ' within Integer range before the cap below.
-            kakutokuexp = saisyomaxexp(100) + ((lv - 100) * 50000)
+            saidaiexp = saisyomaxexp(100) + ((lv - 100) * 50000)
         Else
-            kakutokuexp = saisyomaxexp(lv)
+            saidaiexp = saisyomaxexp(lv)
         End If
         ' While the level is below saidaitoutatulv, one level never costs more than 30000.
-        If lv < saidaitoutatulv AndAlso kakutokuexp > 30000 Then kakutokuexp = 30000
-        If kakutokuexp > 99990000 Then kakutokuexp = 99990000
-        Return kakutokuexp
+        If lv < saidaitoutatulv AndAlso saidaiexp > 30000 Then saidaiexp = 30000
+        If saidaiexp > 99990000 Then saidaiexp = 99990000
+        Return saidaiexp
     End Function
 
     '才能限界までの獲得経験値取得
@@ -1857,11 +1856,11 @@ Public Class Form1
 
     Public Function 部屋マップ表示メイン(Optional 強制更新 As Integer = 0) As Integer
         Dim ii, kiaddress, jj, num As Integer
-        Dim x As Boolean
-        Dim 部屋マップ表示画像描画結果バッファ(3) As Integer
-        ' Column and row offsets for up, right, down and left. ZZ(pp, 0) moves the column and
-        ' ZZ(pp, 1) moves the row.
-        Static ZZ(,) As Integer = {{0, -1}, {1, 0}, {0, 1}, {-1, 0}}
+        Dim 扉一致 As Boolean
+        Dim 扉タイル(3) As Integer
+        ' Column and row offsets for up, right, down and left. 方向差分(pp, 0) moves the column and
+        ' 方向差分(pp, 1) moves the row.
+        Static 方向差分(,) As Integer = {{0, -1}, {1, 0}, {0, 1}, {-1, 0}}
         Try
             If messagenumber <> 0 Then Return 0
             If heyamaphyouji = True Then
@@ -1959,19 +1958,19 @@ Public Class Form1
                         ' Tile index in a grid 50 tiles wide with an offset of 8. For example,
                         ' coordinates 3 and 5 give 11 × 50 + 13 = 563, which is byte offset 2252.
                         k = ((Data.mapdata(mapdataindex)(2 + pp * 2) + 8) * 50) + Data.mapdata(mapdataindex)(3 + pp * 2) + 8
-                        x = ReadProcessMemory(hProcess, kiaddress + k * 4, 部屋マップ表示画像描画結果バッファ(pp), 4, read)
-                        If x = False Then Exit For
+                        扉一致 = ReadProcessMemory(hProcess, kiaddress + k * 4, 扉タイル(pp), 4, read)
+                        If 扉一致 = False Then Exit For
                         ' The tile value &HC9 must appear exactly where the floor grid has a 3
                         ' cell in that direction. Any mismatch means the room data is not ready
                         ' yet, and the loop retries.
-                        If nijigenmap(0)(j + ZZ(pp, 1), i + ZZ(pp, 0)) = 3 Then
-                            If 部屋マップ表示画像描画結果バッファ(pp) <> &HC9 Then x = False
+                        If nijigenmap(0)(j + 方向差分(pp, 1), i + 方向差分(pp, 0)) = 3 Then
+                            If 扉タイル(pp) <> &HC9 Then 扉一致 = False
                         Else
-                            If 部屋マップ表示画像描画結果バッファ(pp) = &HC9 Then x = False
+                            If 扉タイル(pp) = &HC9 Then 扉一致 = False
                         End If
-                        If x = False Then Exit For
+                        If 扉一致 = False Then Exit For
                     Next
-                    If x = True Then Exit For
+                    If 扉一致 = True Then Exit For
                     System.Threading.Thread.Sleep(100)
                 Next
                 If num > maxokimonosuu Then
@@ -2098,31 +2097,31 @@ Public Class Form1
     End Function
 
     Public Sub クエストアイテムアドレス取得()
-        Dim ii, jj, ss, list_address, quest_it_address As Integer
-        Dim mold As Integer
+        Dim ii, jj, ss, itemlistaddress, itemaddress As Integer
+        Dim itemkind As Integer
         Try
             ss = AtoV(basey + 156 * 4)
             ' The slot count is capped at 999, so at most 1000 slots are read.
             If ss >= 1000 Then ss = 999
-            list_address = AtoV(basey + 608)
-            list_address = AtoV(AtoV(basex + list_address * 4))
+            itemlistaddress = AtoV(basey + 608)
+            itemlistaddress = AtoV(AtoV(basex + itemlistaddress * 4))
 
             Array.Clear(questitemaddress, 0, questitemaddress.Length)
             akiaddress = 0
             nextquestitemindex = 0
             For ii = 1 To ss + 1
-                jj = AtoV(list_address + ii * 4)
-                quest_it_address = AtoV(AtoV(basex + jj * 4))
-                mold = AtoV(quest_it_address + 0)
-                If mold = &H8 Then 'クエストアイテムアドレス格納
-                    questitemaddress(nextquestitemindex) = quest_it_address + 0
+                jj = AtoV(itemlistaddress + ii * 4)
+                itemaddress = AtoV(AtoV(basex + jj * 4))
+                itemkind = AtoV(itemaddress + 0)
+                If itemkind = &H8 Then 'クエストアイテムアドレス格納
+                    questitemaddress(nextquestitemindex) = itemaddress
                     nextquestitemindex += 1
                     ' questitemaddress holds 15 entries. The first empty slot is included so its
                     ' position is kept in order.
                     If nextquestitemindex >= 15 Then Exit For
-                ElseIf mold = 0 AndAlso akiaddress = 0 Then '空き枠格納
-                    akiaddress = quest_it_address + 0
-                    questitemaddress(nextquestitemindex) = quest_it_address + 0
+                ElseIf itemkind = 0 AndAlso akiaddress = 0 Then '空き枠格納
+                    akiaddress = itemaddress
+                    questitemaddress(nextquestitemindex) = itemaddress
                     nextquestitemindex += 1
                     If nextquestitemindex >= 15 Then Exit For
                 End If
@@ -2135,7 +2134,7 @@ Public Class Form1
     Public Sub クエストアイテム表示()
         Dim jj As Integer
         Dim ii, ss, zokuseiaddress As Integer
-        Dim itemindex As Integer
+        Dim zokuseiindex As Integer
         Dim newlvitem(2) As ListViewItem
         Dim itemname(14) As String
         Try
@@ -2153,12 +2152,12 @@ Public Class Form1
                             If (ss >= &H42 AndAlso ss <= &H9E) OrElse ss = &HAB OrElse ss = &HB2 Then
                                 zokuseiaddress = AtoV(questitemaddress(ii) + 14 * 4) '属性
                                 zokuseiaddress = AtoV(AtoV(basex + zokuseiaddress * 4))
-                                itemindex = 1
+                                zokuseiindex = 1
                                 Do
-                                    If AtoV(zokuseiaddress + itemindex * 4) = 30 Then Exit Do
-                                    itemindex += 1
-                                Loop While itemindex <= 5
-                                If itemindex <= 5 Then
+                                    If AtoV(zokuseiaddress + zokuseiindex * 4) = 30 Then Exit Do
+                                    zokuseiindex += 1
+                                Loop While zokuseiindex <= 5
+                                If zokuseiindex <= 5 Then
                                     itemname(jj) = "-"
                                     jj += 1
                                     Continue For
