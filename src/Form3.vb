@@ -68,7 +68,7 @@ Public Class Form3
         'マップ候補データ上のエリア数値を参照して取得できるかチェック
         f1.ret = Form1.ReadProcessMemory(f1.hProcess, sanmapkouho(番数, 10), f1.mapbuf(0), Form1.checkkosuu * 4, f1.read)
         If f1.ret Then
-            If f1.マップデータ判定(Form1.mapbuf, 0, 0) = 0 Then
+            If f1.マップデータ判定(f1.mapbuf, 0, 0) = 0 Then
                 If f1.errormessage Then MsgBox("このマップ候補は現在データ判定NGです。正しい候補を選択して下さい。")
                 Exit Sub
             End If
@@ -90,8 +90,7 @@ Public Class Form3
         f1.部屋マップ表示メイン(0)
         If f1.messagenumber <> 0 Then f1.エラーメッセージ表示()
         f1.ラベル更新()
-        f1.mapkousinzumi = 0
-        f1 = Nothing
+        f1.mapkousinzumi = False
         Me.Close()
     End Sub
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
@@ -111,7 +110,7 @@ Public Class Form3
                 f1.ret = Form1.ReadProcessMemory(f1.hProcess, f1.mapkouho(k, 10), f1.mapbuf(0), Form1.checkkosuu * 4, f1.read)
 
                 If f1.ret Then
-                    If f1.マップデータ判定(Form1.mapbuf, 0, 0) = 0 Then
+                    If f1.マップデータ判定(f1.mapbuf, 0, 0) = 0 Then
                         l = 0
                     Else
                         For m = 0 To 9
@@ -147,7 +146,7 @@ Public Class Form3
             f1.部屋マップ表示メイン(0)
             If f1.messagenumber <> 0 Then f1.エラーメッセージ表示()
             f1.ラベル更新()
-            f1.mapkousinzumi = 0
+            f1.mapkousinzumi = False
             Me.Close()
         ElseIf f1.mapkouhosuu <= 0 Then
             If f1.errormessage Then MsgBox("マップ候補がありません。候補選択画面表示後、マルグリッド迷宮X層のクエスト外で実行したと考えられます。" & vbCrLf & "再度マップ取得を行って下さい。")
@@ -156,7 +155,6 @@ Public Class Form3
             候補選択画面読込()
             If f1.normalmessage Then MsgBox("マップ候補は残り" & f1.mapkouhosuu & "個あります。")
         End If
-        f1 = Nothing
     End Sub
     Public Sub 候補選択画面読込()
         Dim m As Integer
@@ -178,19 +176,19 @@ Public Class Form3
         ' Hiding runs before showing so that a grid left over from a larger count disappears after
         ' a recheck shrinks the list.
         If f1.mapkouhosuu < 3 Then
-            DataGridView3.Visible = 0
-            Label3.Visible = 0
-            Button3.Visible = 0
+            DataGridView3.Visible = False
+            Label3.Visible = False
+            Button3.Visible = False
         End If
         If f1.mapkouhosuu < 2 Then
-            DataGridView2.Visible = 0
-            Label2.Visible = 0
-            Button2.Visible = 0
+            DataGridView2.Visible = False
+            Label2.Visible = False
+            Button2.Visible = False
         End If
         If f1.mapkouhosuu < 1 Then
-            DataGridView1.Visible = 0
-            Label1.Visible = 0
-            Button1.Visible = 0
+            DataGridView1.Visible = False
+            Label1.Visible = False
+            Button1.Visible = False
         End If
 
 
@@ -203,9 +201,9 @@ Public Class Form3
             f1.マップデータ作成(1)
             f1.マップ色塗り(1)
             Label1.Text = Hex(sanmapkouho(0, 10))
-            DataGridView1.Visible = 1
-            Label1.Visible = 1
-            Button1.Visible = 1
+            DataGridView1.Visible = True
+            Label1.Visible = True
+            Button1.Visible = True
         End If
         If f1.mapkouhosuu >= 2 Then
             For m = 0 To 9
@@ -214,9 +212,9 @@ Public Class Form3
             f1.マップデータ作成(2)
             f1.マップ色塗り(2)
             Label2.Text = Hex(sanmapkouho(1, 10))
-            DataGridView2.Visible = 1
-            Label2.Visible = 1
-            Button2.Visible = 1
+            DataGridView2.Visible = True
+            Label2.Visible = True
+            Button2.Visible = True
         End If
         If f1.mapkouhosuu >= 3 Then
             For m = 0 To 9
@@ -225,13 +223,12 @@ Public Class Form3
             f1.マップデータ作成(3)
             f1.マップ色塗り(3)
             Label3.Text = Hex(sanmapkouho(2, 10))
-            DataGridView3.Visible = 1
-            Label3.Visible = 1
-            Button3.Visible = 1
+            DataGridView3.Visible = True
+            Label3.Visible = True
+            Button3.Visible = True
         End If
         Label4.Text = "候補数：" & f1.mapkouhosuu
-        f1.mapkousinzumi = 0
-        f1 = Nothing
+        f1.mapkousinzumi = False
     End Sub
     Public Sub 三番目までの候補作成()
         ' Cleared first so that a row freed by a recheck does not keep an older candidate.
@@ -255,6 +252,5 @@ Public Class Form3
                 Next
             End If
         Next
-        f1 = Nothing
     End Sub
 End Class
