@@ -136,7 +136,7 @@ Public Class Form1
     Friend heyamapgridsize As Integer
     Friend heyamapmargin As Integer '描画領域のマージン
     Friend heyamapmojiitihoseix, heyamapmojiitihoseiy As Integer '文字位置補正用
-    Friend iiq As Integer 'ゲーム情報、全体的なイベント発生中かを返す
+    Friend scene As Integer 'ゲーム情報、全体的なイベント発生中かを返す
     Friend okimonomap(33, 33) As Integer
     Friend okimono(maxokimonosuu - 1, 2) As Integer
     Friend mapid As Integer
@@ -1879,8 +1879,8 @@ Public Class Form1
                 End If
                 If basex = 0 OrElse basey = 0 Then Call Basexy取得()
                 '歩行中
-                If itemsikibetu = False OrElse 強制更新 = 1 Then iiq = AtoV(basey + 656)
-                If iiq <> 147 Then Return 1
+                If itemsikibetu = False OrElse 強制更新 = 1 Then scene = AtoV(basey + 656)
+                If scene <> 147 Then Return 1
                 ' QD(0) is read again here only when 現在地枠移動 is not keeping it current, or when the
                 ' update is forced.
                 If genzaitihyouji = False OrElse 強制更新 = 1 Then
@@ -2033,8 +2033,8 @@ Public Class Form1
                     Return 0
                 End If
                 If basex = 0 OrElse basey = 0 Then Call Basexy取得()
-                iiq = AtoV(basey + 656)
-                If iiq <> 147 Then
+                scene = AtoV(basey + 656)
+                If scene <> 147 Then
                     If itemsikibetustatus > 0 Then
                         If Form6 IsNot Nothing Then Form6.ListView1.Items.Clear()
                         itemsikibetustatus = 0
