@@ -32,7 +32,7 @@ Public Class Form5
             End If
             ' Disposed and cleared so the PictureBox never paints a disposed bitmap.
             With PictureBox1
-                If .Image Is Nothing = False Then
+                If .Image IsNot Nothing Then
                     .Image.Dispose()
                     .Image = Nothing
                 End If
@@ -51,7 +51,7 @@ Public Class Form5
         Dim frm1 As Form1 = Form1
         ' The box spans 34 cells, the same span as the rotated map's corners. With gridsize 6 and
         ' margin 10 the box is 225 wide and 228 high.
-        heyamapwidth = frm1.heyamapgridsize * 34 '・・・これはなんの数なんだろう？
+        heyamapwidth = frm1.heyamapgridsize * 34
         With PictureBox1
             .Width = heyamapwidth + 1 + frm1.heyamapmargin * 2
             .Height = heyamapwidth + 4 + frm1.heyamapmargin * 2
@@ -301,7 +301,7 @@ Public Class Form5
                 ' The previous image is disposed before bmp replaces it. From here the PictureBox
                 ' holds bmp, and Form5_Closing disposes it.
                 With PictureBox1
-                    If .Image Is Nothing = False Then
+                    If .Image IsNot Nothing Then
                         .Image.Dispose()
                     End If
                     .Image = bmp
